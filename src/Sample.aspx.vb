@@ -13,7 +13,9 @@ Public Class Sample
     Dim order As New List(Of Orders)
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-
+        If Not IsPostBack Then
+            BindDataSource()
+        End If
     End Sub
     ''' <summary>
     ''' Called from script as a page method and answered as JSON, so it has no access to page or
@@ -54,6 +56,7 @@ Public Class Sample
             FreightId += 6
         Next
 
+        Me.ViewState("DataSource") = order
         Grid.DataSource = order
         Grid.DataBind()
 
@@ -78,14 +81,13 @@ Public Class Sample
         Dim arg As Dictionary(Of String, Object) = TryCast(record, Dictionary(Of String, Object))
 
         If eventType = "endEdit" Then
-            Dim bndedit As New Orders()
+            Dim bndedit As Orders = If(dsource.Where(Function(p) p.OrderID = Convert.ToInt32(arg("OrderID"))).FirstOrDefault(), New Orders())
             For Each entry In arg
                 Dim ent = entry
-                ' OrderID has to arrive before the other keys. Fields read earlier are set on the
-                ' placeholder object and lost. If no record matches, bndedit is Nothing and the
-                ' next line throws.
+                ' The record is found by OrderID before the loop, so the keys may come in any
+                ' order. If no record matches, the fields go to a placeholder object and the list
+                ' stays as it was.
                 If ent.Key = "OrderID" Then
-                    bndedit = dsource.Where(Function(p) p.OrderID = Convert.ToInt32(ent.Value)).FirstOrDefault()
                     bndedit.OrderID = Convert.ToInt32(ent.Value)
                 ElseIf ent.Key = "CustomerID" Then
                     bndedit.CustomerID = Convert.ToString(ent.Value)
