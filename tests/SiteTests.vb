@@ -32,10 +32,6 @@ Public Class SiteTests
         Return Regex.Matches(html, "<tr>\s*<td>(.*?)</td>\s*</tr>").Select(Function(m) m.Groups(1).Value.Replace("</td><td>", "|")).ToList()
     End Function
 
-    Private Shared Function PlainText(html As String) As String
-        Return Regex.Replace(Regex.Replace(html, "<[^>]+>", ""), "\s+", " ")
-    End Function
-
     <Fact>
     Public Sub OrdersPageShowsTheFortyEightOrders()
         Dim orders = Rows(client.GetStringAsync("Sample").Result)
@@ -100,7 +96,7 @@ Public Class SiteTests
         Dim response = client.GetAsync("__FriendlyUrls_SwitchView/Mobile?ReturnUrl=/Default").Result
         Dim html = response.Content.ReadAsStringAsync().Result
         Assert.Equal("/Default", response.RequestMessage.RequestUri.AbsolutePath)
-        Assert.Contains("Mobile view | Switch to Desktop", PlainText(html))
+        Assert.Contains("Mobile view | Switch to Desktop", Regex.Replace(Regex.Replace(html, "<[^>]+>", ""), "\s+", " "))
         Dim link = WebUtility.HtmlDecode(Regex.Match(html, "<a href=""([^""]+)"">Switch to").Groups(1).Value)
         html = client.GetStringAsync(link).Result
         Assert.Contains("Back end", html)
