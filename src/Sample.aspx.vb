@@ -42,18 +42,18 @@ Public Class Sample
         ' Eight passes of six rows give 48 orders with OrderIDs 10001 to 10048 and EmployeeIDs 1
         ' to 48.
         Dim recordId As Integer = 10000
-        Dim FreightId As Integer = 0
+        Dim employeeId As Integer = 0
         For j As Integer = 1 To 8
 
-            order.Add(New Orders(recordId + 1, "VINET", FreightId + 1, 32.38, New DateTime(2014, 12, 25), "Reims"))
-            order.Add(New Orders(recordId + 2, "TOMSP", FreightId + 2, 11.61, New DateTime(2014, 12, 21), "Munster"))
-            order.Add(New Orders(recordId + 3, "ANATER", FreightId + 3, 45.34, New DateTime(2014, 10, 18), "Berlin"))
-            order.Add(New Orders(recordId + 4, "ALFKI", FreightId + 4, 37.28, New DateTime(2014, 11, 23), "Mexico"))
-            order.Add(New Orders(recordId + 5, "FRGYE", FreightId + 5, 67, New DateTime(2014, 5, 5), "Colchester"))
-            order.Add(New Orders(recordId + 6, "JGERT", FreightId + 6, 23.32, New DateTime(2014, 10, 18), "Newyork"))
+            order.Add(New Orders(recordId + 1, "VINET", employeeId + 1, 32.38, New DateTime(2014, 12, 25), "Reims"))
+            order.Add(New Orders(recordId + 2, "TOMSP", employeeId + 2, 11.61, New DateTime(2014, 12, 21), "Munster"))
+            order.Add(New Orders(recordId + 3, "ANATER", employeeId + 3, 45.34, New DateTime(2014, 10, 18), "Berlin"))
+            order.Add(New Orders(recordId + 4, "ALFKI", employeeId + 4, 37.28, New DateTime(2014, 11, 23), "Mexico"))
+            order.Add(New Orders(recordId + 5, "FRGYE", employeeId + 5, 67, New DateTime(2014, 5, 5), "Colchester"))
+            order.Add(New Orders(recordId + 6, "JGERT", employeeId + 6, 23.32, New DateTime(2014, 10, 18), "Newyork"))
 
             recordId += 6
-            FreightId += 6
+            employeeId += 6
         Next
 
         Me.ViewState("DataSource") = order
