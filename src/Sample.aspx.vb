@@ -83,20 +83,19 @@ Public Class Sample
         If eventType = "endEdit" Then
             Dim bndedit As Orders = If(dsource.Where(Function(p) p.OrderID = Convert.ToInt32(arg("OrderID"))).FirstOrDefault(), New Orders())
             For Each entry In arg
-                Dim ent = entry
                 ' The record is found by OrderID before the loop, so the keys may come in any
                 ' order. If no record matches, the fields go to a placeholder object and the list
                 ' stays as it was.
-                If ent.Key = "OrderID" Then
-                    bndedit.OrderID = Convert.ToInt32(ent.Value)
-                ElseIf ent.Key = "CustomerID" Then
-                    bndedit.CustomerID = Convert.ToString(ent.Value)
-                ElseIf ent.Key = "EmployeeID" Then
-                    bndedit.EmployeeID = Convert.ToInt32(ent.Value)
-                ElseIf ent.Key = "Freight" Then
-                    bndedit.Freight = Convert.ToDouble(ent.Value)
-                ElseIf ent.Key = "ShipCity" Then
-                    bndedit.ShipCity = Convert.ToString(ent.Value)
+                If entry.Key = "OrderID" Then
+                    bndedit.OrderID = Convert.ToInt32(entry.Value)
+                ElseIf entry.Key = "CustomerID" Then
+                    bndedit.CustomerID = Convert.ToString(entry.Value)
+                ElseIf entry.Key = "EmployeeID" Then
+                    bndedit.EmployeeID = Convert.ToInt32(entry.Value)
+                ElseIf entry.Key = "Freight" Then
+                    bndedit.Freight = Convert.ToDouble(entry.Value)
+                ElseIf entry.Key = "ShipCity" Then
+                    bndedit.ShipCity = Convert.ToString(entry.Value)
                 End If
             Next
         ElseIf eventType = "endAdd" Then
@@ -118,9 +117,8 @@ Public Class Sample
             dsource.Insert(0, bndAdd)
         ElseIf eventType = "endDelete" Then
             For Each entry In arg
-                Dim ent = entry
-                If ent.Key = "OrderID" Then
-                    Dim rcd As Orders = dsource.Where(Function(p) p.OrderID = CInt(ent.Value)).FirstOrDefault()
+                If entry.Key = "OrderID" Then
+                    Dim rcd As Orders = dsource.Where(Function(p) p.OrderID = CInt(entry.Value)).FirstOrDefault()
                     ' When nothing matches, rcd is Nothing, Remove returns False and the list
                     ' stays as it was.
                     dsource.Remove(rcd)
