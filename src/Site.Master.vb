@@ -47,10 +47,10 @@ Public Class SiteMaster
             ' Set Anti-XSRF token
             ViewState(AntiXsrfTokenKey) = Page.ViewStateUserKey
             ' An empty string stands in for a missing user name, so anonymous users compare equal.
-            ViewState(AntiXsrfUserNameKey) = If(Context.User.Identity.Name, [String].Empty)
+            ViewState(AntiXsrfUserNameKey) = If(Context.User.Identity.Name, String.Empty)
         Else
             ' Validate the Anti-XSRF token
-            If DirectCast(ViewState(AntiXsrfTokenKey), String) <> _antiXsrfTokenValue Or DirectCast(ViewState(AntiXsrfUserNameKey), String) <> (If(Context.User.Identity.Name, [String].[Empty])) Then
+            If DirectCast(ViewState(AntiXsrfTokenKey), String) <> _antiXsrfTokenValue Or DirectCast(ViewState(AntiXsrfUserNameKey), String) <> (If(Context.User.Identity.Name, String.Empty)) Then
                 Throw New InvalidOperationException("Validation of Anti-XSRF token failed.")
             End If
         End If
